@@ -165,16 +165,10 @@ Public Class AppMainForm
             ' on Yes.
             If Not String.IsNullOrEmpty(My.GlobalVariables.UpdatePath) Then
                 MyBase.Visible = False
-                Dim DialogPage As New TaskDialogPage With {.Icon = TaskDialogIcon.Information,
-                                                   .Caption = My.Application.Info.AssemblyName,
-                                                   .Heading = My.Resources.InfoUpdate,
-                                                   .Text = My.Resources.UpdateQuestion1 & " " &
-                                                   My.GlobalVariables.UpdateDate.ToShortDateString & " " &
-                                                   My.Resources.UpdateQuestion2,
-                                                   .AllowCancel = True,
-                                                   .Buttons = New TaskDialogButtonCollection From {TaskDialogButton.Yes, TaskDialogButton.No},
-                                                   .DefaultButton = TaskDialogButton.Yes}
-                If TaskDialog.ShowDialog(Me, DialogPage, TaskDialogStartupLocation.CenterOwner) = TaskDialogButton.Yes Then
+                If MessageBox.Show(Me, My.Resources.InfoUpdate & vbCrLf & vbCrLf & My.Resources.UpdateQuestion1 & " " &
+                                   My.GlobalVariables.UpdateDate.ToShortDateString & " " & My.Resources.UpdateQuestion2,
+                                   My.Application.Info.AssemblyName, MessageBoxButtons.YesNo, MessageBoxIcon.Information,
+                                   MessageBoxDefaultButton.Button1) = DialogResult.Yes Then
                     Process.Start(My.GlobalVariables.UpdatePath)
                 End If
             End If
@@ -427,10 +421,9 @@ Public Class AppMainForm
                 rtxtWxMed.Select(StrongIndex, Strong.Length - (If(Culture = "de", 3, 0)))
             End If
         End If
-        NF.Dispose()
-        BF.Dispose()
+        ' NF and BF stay undisposed: under Mono the box keeps the fonts it is given.
     End Sub
-    Private Sub FormatObs(Document As HtmlDocument, TextColor As Color, Box As RichTextBox, Culture As String)
+    Private Sub FormatObs(Document As HtmlDocument, TextColor As Color, Box As ccRichTextBox, Culture As String)
         'Extract titles and paragraph contents and assign them to the textbox.
         Dim P As HtmlNodeCollection = Document.DocumentNode.SelectNodes("//*[@class='content-container static']//p")
         If P IsNot Nothing Then
@@ -535,7 +528,7 @@ Public Class AppMainForm
             Box.AppendText(vbCrLf & My.Resources.WindForce & ".")
         End If
     End Sub
-    Private Shared Sub AppendRuler(Box As RichTextBox)
+    Private Shared Sub AppendRuler(Box As ccRichTextBox)
         Box.SelectionFont = New Font(Box.Font, FontStyle.Bold)
         Box.AppendText(New String("_"c, 75) & vbCrLf & vbCrLf)
     End Sub
@@ -602,7 +595,7 @@ Public Class AppMainForm
             LastBlank = Blank
         Next
         rtxtSynop.AppendText(vbCrLf & vbCrLf & "© " & Date.UtcNow.Year.ToString & " " & My.Resources.DWD)
-        BF.Dispose()
+        ' BF stays undisposed: under Mono the box keeps the fonts it is given.
     End Sub
     ''' <summary>
     ''' Opens the last saved file with its associated program and ignores failures. It does nothing

@@ -1,5 +1,6 @@
 Imports System.ComponentModel
 Imports System.Drawing.Printing
+Imports System.Runtime.CompilerServices
 
 ''' <summary>
 ''' Module-level state carries progress between PrintPage calls, so only one print job may run at a
@@ -447,5 +448,13 @@ Friend Module PrintRoutine
         Catch ex As Exception
 
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Graphics.DrawRectangle for a RectangleF, which .NET Framework 4.8 lacks.
+    ''' </summary>
+    <Extension>
+    Friend Sub DrawRectangle(G As Graphics, Pen As Pen, Rect As RectangleF)
+        G.DrawRectangle(Pen, Rect.X, Rect.Y, Rect.Width, Rect.Height)
     End Sub
 End Module

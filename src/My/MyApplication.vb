@@ -9,10 +9,6 @@ Partial Friend Class MyApplication
     Private Const Path As String = "https://updates.example/onewebmedia/"
     Private Const FileName As String = "DWDmarine_Setup.exe"
 
-    Private Sub MyApplication_ApplyApplicationDefaults(sender As Object, e As ApplyApplicationDefaultsEventArgs) Handles Me.ApplyApplicationDefaults
-        e.HighDpiMode = HighDpiMode.DpiUnaware
-    End Sub
-
     Private Sub MyApplication_Startup(ByVal sender As Object, ByVal e As ApplicationServices.StartupEventArgs) Handles Me.Startup
         Dim debuggerpresent As Boolean
 

@@ -1,0 +1,15 @@
+#!/usr/bin/env bash
+# Brings up DWDmarine's stand-ins: builds the kernel32 stand-in, sets up and starts the web
+# stand-in, and starts an Xvfb display on :99 when DISPLAY is unset (source this file to keep it).
+cd "$(dirname "${BASH_SOURCE[0]}")/.."
+mkdir -p stubs/build
+[ stubs/build/libkernel32.so -nt stubs/kernel32.c ] || gcc -shared -fPIC -O2 -o stubs/build/libkernel32.so stubs/kernel32.c
+bash stubs/web/setup.sh
+if [ -z "$DISPLAY" ]; then
+  export DISPLAY=:99
+  if ! xdpyinfo >/dev/null 2>&1; then
+    Xvfb :99 -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 &
+    for _ in $(seq 50); do xdpyinfo >/dev/null 2>&1 && break; sleep 0.1; done
+  fi
+fi
+cd - >/dev/null

@@ -1,0 +1,3 @@
+Public Class ccLayoutPanel
+    Inherits TableLayoutPanel
+End Class
