@@ -298,18 +298,18 @@ Public Class AppMainForm
                 Dim GaleIndex As Integer = Text.IndexOf(Gales)
                 Dim StormIndex As Integer = Text.IndexOf(Storm)
                 If StormIndex >= 0 Then
-                    rtxtWxNaB.SelectionFont = New Font(rtxtWxNaB.Font, FontStyle.Bold)
                     ' The German phrases end in " zu". Subtracting 3 keeps just the warning word,
                     ' e.g. "Sturm zu" selects "Sturm".
                     rtxtWxNaB.Select(StormIndex, Storm.Length - (If(Culture = "de", 3, 0)))
+                    rtxtWxNaB.SelectionFont = New Font(rtxtWxNaB.Font, FontStyle.Bold)
                 End If
                 If GaleIndex >= 0 Then
-                    rtxtWxNaB.SelectionFont = New Font(rtxtWxNaB.Font, FontStyle.Bold)
                     rtxtWxNaB.Select(GaleIndex, Gales.Length - (If(Culture = "de", 3, 0)))
+                    rtxtWxNaB.SelectionFont = New Font(rtxtWxNaB.Font, FontStyle.Bold)
                 End If
                 If StrongIndex >= 0 Then
-                    rtxtWxNaB.SelectionFont = New Font(rtxtWxNaB.Font, FontStyle.Bold)
                     rtxtWxNaB.Select(StrongIndex, Strong.Length - (If(Culture = "de", 3, 0)))
+                    rtxtWxNaB.SelectionFont = New Font(rtxtWxNaB.Font, FontStyle.Bold)
                 End If
             End If
         End If
@@ -409,16 +409,16 @@ Public Class AppMainForm
             Dim GaleIndex As Integer = Text.IndexOf(Gales)
             Dim StormIndex As Integer = Text.IndexOf(Storm)
             If StormIndex >= 0 Then
-                rtxtWxMed.SelectionFont = BF
                 rtxtWxMed.Select(StormIndex, Storm.Length - (If(Culture = "de", 3, 0)))
+                rtxtWxMed.SelectionFont = BF
             End If
             If GaleIndex >= 0 Then
-                rtxtWxMed.SelectionFont = BF
                 rtxtWxMed.Select(GaleIndex, Gales.Length - (If(Culture = "de", 3, 0)))
+                rtxtWxMed.SelectionFont = BF
             End If
             If StrongIndex >= 0 Then
-                rtxtWxMed.SelectionFont = BF
                 rtxtWxMed.Select(StrongIndex, Strong.Length - (If(Culture = "de", 3, 0)))
+                rtxtWxMed.SelectionFont = BF
             End If
         End If
         ' NF and BF stay undisposed: under Mono the box keeps the fonts it is given.

@@ -4,7 +4,6 @@ Public Class StartTests
         Dim App As New RunningApp
         Try
             App.WaitForDownloads()
-            App.WaitFor(Function() App.SurfaceEnabled.Count = 2, "tabSurface to be enabled again")
             Assert.Equal({False, True}, App.SurfaceEnabled)
             App.Do(Sub()
                        Assert.True(App.Form.tab500hPa.Enabled AndAlso App.Form.tabWindAndSea.Enabled AndAlso App.Form.tabWx.Enabled)
