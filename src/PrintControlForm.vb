@@ -171,9 +171,10 @@ Public Class PrintControlForm
 
         End If
 
-        ' The form is hidden rather than closed, so PrintCompleted can close it later and
-        ' OnFormClosing saves the selection then.
-        Visible = False
+        ' Ends the dialog with the printer dialog's answer, which hides the form and saves the
+        ' selection in OnFormClosing; PrintCompleted closes it later. (Hiding it instead leaves the
+        ' main form disabled under Mono.)
+        Me.DialogResult = DialogResult
 
     End Sub
 

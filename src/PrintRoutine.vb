@@ -40,6 +40,11 @@ Friend Module PrintRoutine
     Private m_rtxtSynop As ccRichTextBox
     Private m_DateAndTime As Date
     Private WithEvents m_PrintDocument As PrintDocument
+    ''' <summary>
+    ''' Mono's printer graphics place text in points but all else in hundredths of an inch, so text
+    ''' is drawn scaled by 0.72 while a job prints there; previews need no scale.
+    ''' </summary>
+    Friend TextScale As Single = 1
 
     ''' <summary>
     ''' Resets progress so each Print call starts again with the first chosen section on page one.
@@ -57,6 +62,7 @@ Friend Module PrintRoutine
         m_IsSynopPrinted = False
         m_PageNum = 0
         m_FirstCharOnPage = 0
+        TextScale = If(Type.GetType("Mono.Runtime") IsNot Nothing AndAlso Not m_PrintDocument.PrintController.IsPreview, 0.72F, 1.0F)
     End Sub
 
     ''' <summary>
@@ -66,7 +72,9 @@ Friend Module PrintRoutine
     ''' </summary>
     Private Sub OnPrintPage(sender As Object, e As PrintPageEventArgs) Handles m_PrintDocument.PrintPage
 
-        Using g As Graphics = e.Graphics
+        ' e.Graphics belongs to the print controller, which ends the page with it, so it is not
+        ' disposed here.
+        Dim g As Graphics = e.Graphics
             Using Pen As New Pen(Color.DarkSlateGray)
 
                 Dim OuterRect As New RectangleF(e.MarginBounds.X, e.MarginBounds.Y, e.MarginBounds.Width, e.MarginBounds.Height)
@@ -86,7 +94,10 @@ Friend Module PrintRoutine
                                     .Alignment = StringAlignment.Center,
                                     .LineAlignment = StringAlignment.Near
                                 }
+                        ' Mono clips text on printer graphics in the wrong units, which loses the footer.
+                        MyStringFormat.FormatFlags = StringFormatFlags.NoClip
 
+                        g.ScaleTransform(TextScale, TextScale)
                         e.Graphics.DrawString(My.Application.Info.ProductName, TitleFont, Brushes.Black, OuterRect, MyStringFormat)
                         MyStringFormat.LineAlignment = StringAlignment.Far
                         MyStringFormat.Alignment = StringAlignment.Near
@@ -100,6 +111,7 @@ Friend Module PrintRoutine
                         ' No conversion happens here, so the caller must pass a UTC time. Day
                         ' names follow the current culture.
                         e.Graphics.DrawString($"{m_DateAndTime.ToString("ddd, dd.MM.yyyy HH:mm")} UTC", AppInfoFont, Brushes.Black, OuterRect, MyStringFormat)
+                        g.ResetTransform()
 
                         InnerRect = OuterRect
                         ' Leaves two title-line heights at the top and two footer-line heights at
@@ -145,9 +157,12 @@ Friend Module PrintRoutine
                 ' # Bodenkarten
                 If m_Surface AndAlso Not m_IsSurfacePrinted Then
                     ' Three columns by two rows at the 1280 by 910 shape; a width of 700 gives
-                    ' cells of about 233 by 166. These charts are drawn without checking the
-                    ' remaining height.
+                    ' cells of about 233 by 166. Both rows must fit, as for the wind and sea maps.
                     CursorRect.Width /= 3
+                    If CursorRect.Height < 2 * CursorRect.Width / 1280 * 910 Then
+                        e.HasMorePages = True
+                        Exit Sub
+                    End If
                     CursorRect.Height = CursorRect.Width / 1280 * 910
                     For i As Integer = 1 To 6
                         g.DrawImage(m_Images(i), CursorRect)
@@ -172,6 +187,10 @@ Friend Module PrintRoutine
                 If m_Press500 AndAlso Not m_Is500hPaPrinted Then
                     CursorRect.Width /= 3
                     ' Same 3 by 2 grid, at the 959 by 770 shape.
+                    If CursorRect.Height < 2 * CursorRect.Width / 959 * 770 Then
+                        e.HasMorePages = True
+                        Exit Sub
+                    End If
                     CursorRect.Height = CursorRect.Width / 959 * 770
                     For i = 7 To 12
                         g.DrawImage(m_Images(i), CursorRect)
@@ -405,7 +424,6 @@ Friend Module PrintRoutine
                 'Gesamten Wetterbericht ausgedruckt:
                 e.HasMorePages = False
             End Using
-        End Using
     End Sub
 
     ''' <summary>
@@ -448,6 +466,8 @@ Friend Module PrintRoutine
         Catch ex As Exception
 
         End Try
+        ' The scale holds for this job only.
+        TextScale = 1
     End Sub
 
     ''' <summary>

@@ -88,7 +88,9 @@ Public Class ccRichTextBox
                     Dim Line As String = P.Text.Substring(Pos - P.Start, Finish - Pos)
                     Dim Count As Integer = FitCount(e.Graphics, Line, P.Font, Area.Width, Format)
                     If Not measureOnly Then
+                        e.Graphics.ScaleTransform(PrintRoutine.TextScale, PrintRoutine.TextScale)
                         e.Graphics.DrawString(Line.Substring(0, Count), P.Font, Brush, Area.Left, Y, Format)
+                        e.Graphics.ResetTransform()
                     End If
                     Y += Height
                     Pos += Count

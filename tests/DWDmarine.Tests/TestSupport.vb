@@ -79,21 +79,33 @@ Friend Module TestSupport
     End Sub
 
     ''' <summary>
-    ''' The message box that the program shows, with its text, once it is up.
+    ''' The first open form that fits, once it is visible.
     ''' </summary>
-    Friend Function WaitForMessageBox(Optional Seconds As Integer = 60) As (Box As Form, Text As String)
+    Friend Function WaitForForm(Fits As Func(Of Form, Boolean), Optional Seconds As Integer = 60) As Form
         Dim Until As Date = Date.Now.AddSeconds(Seconds)
         While Date.Now < Until
-            For Each Box As Form In Application.OpenForms.Cast(Of Form).ToList()
-                If Box.GetType().Name = "MessageBoxForm" AndAlso Box.Visible Then
-                    Dim Text As Object = Box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(Box)
-                    Return (Box, CStr(Text))
-                End If
-            Next
+            Dim Found As Form = Application.OpenForms.Cast(Of Form).ToList().FirstOrDefault(Function(F) F.Visible AndAlso Fits(F))
+            If Found IsNot Nothing Then Return Found
             Thread.Sleep(50)
         End While
-        Throw New TimeoutException("no message box")
+        Throw New TimeoutException("no such form")
     End Function
+
+    ''' <summary>
+    ''' The message box that the program shows, with its text, once it is up.
+    ''' </summary>
+    Friend Function WaitForMessageBox() As (Box As Form, Text As String)
+        Dim Box As Form = WaitForForm(Function(F) F.GetType().Name = "MessageBoxForm")
+        Return (Box, CStr(Box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Box)))
+    End Function
+
+    ''' <summary>
+    ''' Presses a key on the main form as the user does, without waiting for what it opens.
+    ''' </summary>
+    Friend Sub PressKey(App As RunningApp, Key As Keys)
+        Dim ProcessCmdKey As MethodInfo = GetType(AppMainForm).GetMethod("ProcessCmdKey", BindingFlags.NonPublic Or BindingFlags.Instance)
+        App.Form.BeginInvoke(New Action(Sub() ProcessCmdKey.Invoke(App.Form, New Object() {New Message, Key})))
+    End Sub
 End Module
 
 ''' <summary>
