@@ -454,8 +454,6 @@ Partial Class AppMainForm
         'chkAutoUpdate
         '
         resources.ApplyResources(Me.chkAutoUpdate, "chkAutoUpdate")
-        Me.chkAutoUpdate.Checked = True
-        Me.chkAutoUpdate.CheckState = System.Windows.Forms.CheckState.Checked
         Me.chkAutoUpdate.Cursor = System.Windows.Forms.Cursors.Hand
         Me.chkAutoUpdate.Name = "chkAutoUpdate"
         Me.chkAutoUpdate.UseVisualStyleBackColor = True

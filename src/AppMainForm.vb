@@ -136,7 +136,8 @@ Public Class AppMainForm
         ElseIf keyData = (m_KeyShowFolder Or Keys.Control) Then
             If IO.Directory.Exists(m_FolderName) Then
                 Try
-                    Process.Start("explorer.exe", m_FolderName)
+                    ' Quoted, so that Mono passes the backslash in the path on.
+                    Process.Start("explorer.exe", """" & m_FolderName & """")
                 Catch
                 End Try
             End If

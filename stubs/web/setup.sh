@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # Sets up and starts DWDmarine's web stand-in: points the four host names at this machine,
-# makes a CA and a server certificate that the system and Mono trust, makes the chart images
-# and starts server.py on 127.0.0.1:443 unless it runs already. Needs root.
+# makes a CA and a server certificate that the system and Mono trust, makes the chart images and
+# the stand-in installer, and starts server.py on 127.0.0.1:443 unless it runs already. Needs root.
 set -e
 cd "$(dirname "$0")"
 hosts="www.dwd.de opendata.dwd.de www.wetterzentrale.de updates.example"
@@ -21,6 +21,11 @@ if ! cmp -s certs/ca.crt /usr/local/share/ca-certificates/dwdmarine-stand-in.crt
   cert-sync --quiet /etc/ssl/certs/ca-certificates.crt
 fi
 python3 charts.py
+# The stand-in installer, its file time two hours on, so that it is newer than a program built now.
+setup=site/updates.example/onewebmedia/DWDmarine_Setup.exe
+mkdir -p "$(dirname "$setup")"
+mcs -nologo -r:System.Windows.Forms.dll -out:"$setup" ../installer/Setup.cs
+touch -d "+2 hours" "$setup"
 if ! (exec 3<>/dev/tcp/127.0.0.1/443) 2>/dev/null; then
   nohup python3 server.py >/dev/null 2>&1 &
   for _ in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/443) 2>/dev/null && break; sleep 0.1; done

@@ -27,8 +27,14 @@ Friend NotInheritable Class RunningApp
         Return T
     End Function
 
-    Friend Sub New(Optional Culture As String = "en-GB")
+    ''' <summary>
+    ''' Starts the program in the culture, with the Info tab's update box as given, and waits for
+    ''' MyApplication's Startup unless told not to.
+    ''' </summary>
+    Friend Sub New(Optional Culture As String = "en-GB", Optional Update As Boolean = False, Optional WaitForStart As Boolean = True)
         Runs.Add(Sub()
+                     Global.DWDmarine.My.MySettings.Default.IsAutomaticUpdate = Update
+                     Global.DWDmarine.My.GlobalVariables.UpdatePath = Nothing
                      Thread.CurrentThread.CurrentCulture = New CultureInfo(Culture)
                      Thread.CurrentThread.CurrentUICulture = New CultureInfo(Culture)
                      Dim App As New Global.DWDmarine.My.MyApplication
@@ -46,7 +52,7 @@ Friend NotInheritable Class RunningApp
                          m_Ended.Set()
                      End Try
                  End Sub)
-        Assert.True(m_Started.Wait(30000), "MyApplication did not start")
+        If WaitForStart Then Assert.True(m_Started.Wait(30000), "MyApplication did not start")
     End Sub
 
     ''' <summary>

@@ -25,8 +25,15 @@ Friend Module TestSupport
     ''' <summary>
     ''' A file of the web stand-in, by host and path.
     ''' </summary>
-    Friend Function SiteFile(HostAndPath As String, <CallerFilePath> Optional Here As String = "") As String
-        Return Path.Combine(Path.GetDirectoryName(Here), "..", "..", "stubs", "web", "site", HostAndPath)
+    Friend Function SiteFile(HostAndPath As String) As String
+        Return RepoFile("stubs/web/site/" & HostAndPath)
+    End Function
+
+    ''' <summary>
+    ''' A file of this checkout, by its path from the top.
+    ''' </summary>
+    Friend Function RepoFile(PathFromTop As String, <CallerFilePath> Optional Here As String = "") As String
+        Return Path.GetFullPath(Path.Combine(Path.GetDirectoryName(Here), "..", "..", PathFromTop))
     End Function
 
     ''' <summary>
@@ -100,11 +107,13 @@ Friend Module TestSupport
     End Function
 
     ''' <summary>
-    ''' Presses a key on the main form as the user does, without waiting for what it opens.
+    ''' Presses a key on the main form as the user does; from the form's thread at once, else
+    ''' without waiting for what it opens.
     ''' </summary>
     Friend Sub PressKey(App As RunningApp, Key As Keys)
         Dim ProcessCmdKey As MethodInfo = GetType(AppMainForm).GetMethod("ProcessCmdKey", BindingFlags.NonPublic Or BindingFlags.Instance)
-        App.Form.BeginInvoke(New Action(Sub() ProcessCmdKey.Invoke(App.Form, New Object() {New Message, Key})))
+        Dim Press As Action = Sub() ProcessCmdKey.Invoke(App.Form, New Object() {New Message, Key})
+        If App.Form.InvokeRequired Then App.Form.BeginInvoke(Press) Else Press()
     End Sub
 End Module
 
