@@ -8,7 +8,8 @@ mkdir -p stubs/build
 [ stubs/build/libkernel32.so -nt stubs/kernel32.c ] || gcc -shared -fPIC -O2 -o stubs/build/libkernel32.so stubs/kernel32.c
 bash stubs/web/setup.sh
 export PATH="$PWD/stubs/bin:$PATH"
-lpstat -r >/dev/null 2>&1 || { cupsd; for _ in $(seq 50); do lpstat -r >/dev/null 2>&1 && break; sleep 0.1; done; }
+cups_up() { LC_ALL=C lpstat -r 2>/dev/null | grep -qx 'scheduler is running'; }
+cups_up || { cupsd; for _ in $(seq 50); do cups_up && break; sleep 0.1; done; }
 lpstat -p PDF >/dev/null 2>&1 || lpadmin -p PDF -E -v cups-pdf:/ -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null
 if [ -z "$DISPLAY" ]; then
   export DISPLAY=:99

@@ -33,6 +33,8 @@ Public Class PrintTests
         Dim Dialog As Form = WaitForForm(Function(F) TypeOf F IsNot PrintControlForm AndAlso
                                              AllControls(F).OfType(Of Button).Any(Function(B) B.Text = "Cancel"))
         Dialog.Invoke(New Action(Sub() AllControls(Dialog).OfType(Of Button).First(Function(B) B.Text = Answer).PerformClick()))
+        ' Until the dialog is gone the click handler has not gone on past it.
+        SpinWait.SpinUntil(Function() Not Dialog.Visible, 30000)
     End Sub
 
     Private Shared Function AllControls(Parent As Control) As IEnumerable(Of Control)
@@ -114,6 +116,7 @@ Public Class PrintTests
                                     Assert.Equal({False, True, True}, {Again.chkSatellite.Checked, Again.chkSurface.Checked, Again.chkWxMed.Checked})
                                     Again.Close()
                                 End Sub))
+        App.WaitFor(Function() Again.IsDisposed OrElse Not Again.Visible, "the form to close")
     End Sub
 
     <Fact>
