@@ -1,7 +1,8 @@
 #!/usr/bin/env bash
 # Sets up and starts DWDmarine's web stand-in: points the four host names at this machine,
 # makes a CA and a server certificate that the system and Mono trust, makes the chart images and
-# the stand-in installer, and starts server.py on 127.0.0.1:443 unless it runs already. Needs root.
+# the stand-in installer, and starts server.py on 127.0.0.1:443 unless this checkout's runs already;
+# another checkout's, known by the pid recorded in /run, is stopped first. Needs root.
 set -e
 cd "$(dirname "$0")"
 hosts="www.dwd.de opendata.dwd.de www.wetterzentrale.de updates.example"
@@ -26,7 +27,15 @@ setup=site/updates.example/onewebmedia/DWDmarine_Setup.exe
 mkdir -p "$(dirname "$setup")"
 mcs -nologo -r:System.Windows.Forms.dll -out:"$setup" ../installer/Setup.cs
 touch -d "+2 hours" "$setup"
+pidfile=/run/dwdmarine-web-stand-in.pid
+pid=$(cat "$pidfile" 2>/dev/null) || true
+if [[ -n $pid && $(readlink "/proc/$pid/cwd") != "$(pwd -P)" &&
+   $(tr -d '\0' 2>/dev/null < "/proc/$pid/cmdline") == *python3server.py ]]; then
+  kill "$pid"
+  for _ in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/443) 2>/dev/null || break; sleep 0.1; done
+fi
 if ! (exec 3<>/dev/tcp/127.0.0.1/443) 2>/dev/null; then
   nohup python3 server.py >/dev/null 2>&1 &
+  echo $! > "$pidfile"
   for _ in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/443) 2>/dev/null && break; sleep 0.1; done
 fi
