@@ -27,15 +27,16 @@ setup=site/updates.example/onewebmedia/DWDmarine_Setup.exe
 mkdir -p "$(dirname "$setup")"
 mcs -nologo -r:System.Windows.Forms.dll -out:"$setup" ../installer/Setup.cs
 touch -d "+2 hours" "$setup"
+server_up() { (exec 3<>/dev/tcp/127.0.0.1/443) 2>/dev/null; }
 pidfile=/run/dwdmarine-web-stand-in.pid
 pid=$(cat "$pidfile" 2>/dev/null) || true
 if [[ -n $pid && $(readlink "/proc/$pid/cwd") != "$(pwd -P)" &&
    $(tr -d '\0' 2>/dev/null < "/proc/$pid/cmdline") == *python3server.py ]]; then
   kill "$pid"
-  for _ in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/443) 2>/dev/null || break; sleep 0.1; done
+  for _ in $(seq 50); do server_up || break; sleep 0.1; done
 fi
-if ! (exec 3<>/dev/tcp/127.0.0.1/443) 2>/dev/null; then
+if ! server_up; then
   nohup python3 server.py >/dev/null 2>&1 &
   echo $! > "$pidfile"
-  for _ in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/443) 2>/dev/null && break; sleep 0.1; done
+  for _ in $(seq 50); do server_up && break; sleep 0.1; done
 fi
