@@ -53,6 +53,8 @@ Public Class AppMainForm
             ' Only the change from running to finished plays the sound and opens the PDF.
             If value = False AndAlso m_IsPrintJobRunning = True Then
                 My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+                ' Cleared first, as DisplayPDF does nothing while a job runs.
+                m_IsPrintJobRunning = value
                 Dim BW As New System.ComponentModel.BackgroundWorker
                 AddHandler BW.DoWork, Sub() DisplayPDF()
                 BW.RunWorkerAsync()
@@ -185,10 +187,11 @@ Public Class AppMainForm
         [GetTimeStamp] = Nothing
         If NetworkInterface.GetIsNetworkAvailable Then
             Try
-                Dim Response As HttpResponseMessage = My.GlobalVariables.HttpClient.GetAsync([Identifier], HttpCompletionOption.ResponseHeadersRead).Result
-                If Response.IsSuccessStatusCode Then
-                    [GetTimeStamp] = Response.Content.Headers.LastModified.Value.UtcDateTime
-                End If
+                Using Response As HttpResponseMessage = My.GlobalVariables.HttpClient.GetAsync([Identifier], HttpCompletionOption.ResponseHeadersRead).Result
+                    If Response.IsSuccessStatusCode Then
+                        [GetTimeStamp] = Response.Content.Headers.LastModified.Value.UtcDateTime
+                    End If
+                End Using
             Catch ex As Exception
             End Try
         End If
@@ -758,11 +761,13 @@ Public Class AppMainForm
         If NetworkInterface.GetIsNetworkAvailable Then
             Try
                 For I As Integer = 0 To URLsImages.Length - 1
-                    If My.GlobalVariables.HttpClient.GetAsync(URLsImages(I), HttpCompletionOption.ResponseHeadersRead).Result.IsSuccessStatusCode Then
-                        ' Each URL is requested twice, first headers only, then the full bytes.
-                        Dim ImageBytes As Byte() = Await My.GlobalVariables.HttpClient.GetByteArrayAsync(URLsImages(I))
-                        m_Images.Add(Image.FromStream(New MemoryStream(ImageBytes)))
-                    End If
+                    Using Response As HttpResponseMessage = My.GlobalVariables.HttpClient.GetAsync(URLsImages(I), HttpCompletionOption.ResponseHeadersRead).Result
+                        If Response.IsSuccessStatusCode Then
+                            ' Each URL is requested twice, first headers only, then the full bytes.
+                            Dim ImageBytes As Byte() = Await My.GlobalVariables.HttpClient.GetByteArrayAsync(URLsImages(I))
+                            m_Images.Add(Image.FromStream(New MemoryStream(ImageBytes)))
+                        End If
+                    End Using
                 Next
             Catch ex As Exception
             End Try
@@ -815,13 +820,15 @@ Public Class AppMainForm
         If NetworkInterface.GetIsNetworkAvailable Then
             Try
                 For I As Integer = 0 To Urls.Length - 1
-                    If My.GlobalVariables.HttpClient.GetAsync(Urls(I), HttpCompletionOption.ResponseHeadersRead).Result.IsSuccessStatusCode Then
-                        Dim ByteData As Byte() = Await My.GlobalVariables.HttpClient.GetByteArrayAsync(Urls(I))
-                        Dim Output As String = Encoding.UTF8.GetString(ByteData)
-                        Dim Document As New HtmlDocument
-                        Document.LoadHtml(Output)
-                        m_Forecasts.Add(Document)
-                    End If
+                    Using Response As HttpResponseMessage = My.GlobalVariables.HttpClient.GetAsync(Urls(I), HttpCompletionOption.ResponseHeadersRead).Result
+                        If Response.IsSuccessStatusCode Then
+                            Dim ByteData As Byte() = Await My.GlobalVariables.HttpClient.GetByteArrayAsync(Urls(I))
+                            Dim Output As String = Encoding.UTF8.GetString(ByteData)
+                            Dim Document As New HtmlDocument
+                            Document.LoadHtml(Output)
+                            m_Forecasts.Add(Document)
+                        End If
+                    End Using
                 Next
             Catch ex As Exception
             End Try

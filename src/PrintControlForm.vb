@@ -106,7 +106,10 @@ Public Class PrintControlForm
                     Try
                         File.Delete(m_FileName)
                     Catch ex As Exception
+                        ' No job starts toward a file that cannot be replaced.
+                        MsgBox.Show(ex.Message, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Close()
+                        Exit Sub
                     End Try
 
                 End If
@@ -199,9 +202,9 @@ Public Class PrintControlForm
     End Sub
 
     ''' <summary>
-    ''' Tries an exclusive open up to 101 times, pumping messages between tries. It returns True if
-    ''' the file is still in use. The work runs synchronously, and the returned task is already
-    ''' complete.
+    ''' Tries an exclusive open up to 101 times, pumping messages and waiting a tenth of a second
+    ''' between tries. It returns True if the file is still in use. The work runs synchronously, and
+    ''' the returned task is already complete.
     ''' </summary>
     Private Function IsFileLocked(File As FileInfo) As Task(Of Boolean)
         Dim IsLocked As Boolean = True
@@ -215,6 +218,7 @@ Public Class PrintControlForm
                 End Using
             Catch ex As IOException
                 My.Application.DoEvents()
+                Threading.Thread.Sleep(100)
 
                 Counter = Counter + 1
                 If Counter > 100 Then
@@ -231,6 +235,9 @@ Public Class PrintControlForm
     ''' busy flag is cleared at once.
     ''' </summary>
     Private Async Sub PrintCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs)
+        If e.Error IsNot Nothing Then
+            MsgBox.Show(e.Error.Message, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End If
         If File.Exists(m_FileName) Then
             ' Do not use My.Application.DoEvents() in Async procedures
 

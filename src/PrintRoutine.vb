@@ -146,7 +146,7 @@ Friend Module PrintRoutine
                     g.DrawRectangle(Pen, CursorRect)
                     CursorRect.X = InnerRect.X
                     CursorRect.Y += CursorRect.Height + 20
-                    CursorRect.Height = InnerRect.Height - CursorRect.Y
+                    CursorRect.Height = InnerRect.Bottom - CursorRect.Y
                     CursorRect.Width = InnerRect.Width
                     m_IsSatPrinted = True
                     ' -1 means something has already been drawn on this page, which makes the next
@@ -177,7 +177,7 @@ Friend Module PrintRoutine
                     Next
                     CursorRect.X = InnerRect.X
                     CursorRect.Y += CursorRect.Height + 20
-                    CursorRect.Height = InnerRect.Height - CursorRect.Y
+                    CursorRect.Height = InnerRect.Bottom - CursorRect.Y
                     CursorRect.Width = InnerRect.Width
                     m_IsSurfacePrinted = True
                     m_FirstCharOnPage = -1
@@ -204,7 +204,7 @@ Friend Module PrintRoutine
                     Next
                     CursorRect.X = InnerRect.X
                     CursorRect.Y += CursorRect.Height + 20
-                    CursorRect.Height = InnerRect.Height - CursorRect.Y
+                    CursorRect.Height = InnerRect.Bottom - CursorRect.Y
                     CursorRect.Width = InnerRect.Width
                     m_Is500hPaPrinted = True
                     m_FirstCharOnPage = -1
@@ -218,6 +218,12 @@ Friend Module PrintRoutine
                     ' Two by two grid at the 640 by 468 shape; a width of 700 gives cells of 350
                     ' by about 256, so about 512 of height is needed.
                     Dim ZielHoehe = CursorRect.Width / 640 * 468
+                    ' A page with nothing on it yet has all the height there is, so there the grid
+                    ' shrinks to that height rather than move on to the next page.
+                    If CursorRect.Y = InnerRect.Y AndAlso CursorRect.Height < 2 * ZielHoehe Then
+                        ZielHoehe = CursorRect.Height / 2
+                        CursorRect.Width = ZielHoehe / 468 * 640
+                    End If
 
                     'Hat eine Grafik unter den anderen noch Platz, wird sie auf der Seite ausgedruckt,
                     'sonst kommt sie auf die nächste Seite:
@@ -241,7 +247,7 @@ Friend Module PrintRoutine
                     Next
                     CursorRect.X = InnerRect.X
                     CursorRect.Y += CursorRect.Height + 20
-                    CursorRect.Height = InnerRect.Height - CursorRect.Y
+                    CursorRect.Height = InnerRect.Bottom - CursorRect.Y
                     CursorRect.Width = InnerRect.Width
                     m_IsWindAndSeaNorthPrinted = True
                     m_FirstCharOnPage = -1
@@ -252,6 +258,10 @@ Friend Module PrintRoutine
                     ' Same layout and page break rule as the North Sea maps.
                     CursorRect.Width /= 2
                     Dim ZielHoehe = CursorRect.Width / 640 * 468
+                    If CursorRect.Y = InnerRect.Y AndAlso CursorRect.Height < 2 * ZielHoehe Then
+                        ZielHoehe = CursorRect.Height / 2
+                        CursorRect.Width = ZielHoehe / 468 * 640
+                    End If
                     If CursorRect.Height < 2 * ZielHoehe Then
                         e.HasMorePages = True
                         Exit Sub
@@ -269,7 +279,7 @@ Friend Module PrintRoutine
                     Next
                     CursorRect.X = InnerRect.X
                     CursorRect.Y += CursorRect.Height + 20
-                    CursorRect.Height = InnerRect.Height - CursorRect.Y
+                    CursorRect.Height = InnerRect.Bottom - CursorRect.Y
                     CursorRect.Width = InnerRect.Width
                     m_IsWndAndSeaBalticPrinted = True
                     m_FirstCharOnPage = -1
@@ -280,6 +290,10 @@ Friend Module PrintRoutine
                     ' Same layout and page break rule as the North Sea maps.
                     CursorRect.Width /= 2
                     Dim ZielHoehe As Single = CursorRect.Width / 640 * 468
+                    If CursorRect.Y = InnerRect.Y AndAlso CursorRect.Height < 2 * ZielHoehe Then
+                        ZielHoehe = CursorRect.Height / 2
+                        CursorRect.Width = ZielHoehe / 468 * 640
+                    End If
                     If CursorRect.Height < 2 * ZielHoehe Then
                         e.HasMorePages = True
                         Exit Sub
@@ -298,7 +312,7 @@ Friend Module PrintRoutine
                     Next
                     CursorRect.X = InnerRect.X
                     CursorRect.Y += CursorRect.Height + 20
-                    CursorRect.Height = InnerRect.Height - CursorRect.Y
+                    CursorRect.Height = InnerRect.Bottom - CursorRect.Y
                     CursorRect.Width = InnerRect.Width
                     m_IsWindAndSeaMedWPrinted = True
                     m_FirstCharOnPage = -1
@@ -309,6 +323,10 @@ Friend Module PrintRoutine
                     ' Same layout and page break rule as the North Sea maps.
                     CursorRect.Width /= 2
                     Dim ZielHoehe As Single = CursorRect.Width / 640 * 468
+                    If CursorRect.Y = InnerRect.Y AndAlso CursorRect.Height < 2 * ZielHoehe Then
+                        ZielHoehe = CursorRect.Height / 2
+                        CursorRect.Width = ZielHoehe / 468 * 640
+                    End If
                     If CursorRect.Height < 2 * ZielHoehe Then
                         e.HasMorePages = True
                         Exit Sub
@@ -327,7 +345,7 @@ Friend Module PrintRoutine
                     Next
                     CursorRect.X = InnerRect.X
                     CursorRect.Y += CursorRect.Height + 20
-                    CursorRect.Height = InnerRect.Height - CursorRect.Y
+                    CursorRect.Height = InnerRect.Bottom - CursorRect.Y
                     CursorRect.Width = InnerRect.Width
                     m_IsWindAndSeaMedEPrinted = True
                     m_FirstCharOnPage = -1
@@ -464,10 +482,12 @@ Friend Module PrintRoutine
         Try
             m_PrintDocument.Print()
         Catch ex As Exception
-
+            ' The worker hands the error on to PrintCompleted, which tells the user.
+            Throw
+        Finally
+            ' The scale holds for this job only.
+            TextScale = 1
         End Try
-        ' The scale holds for this job only.
-        TextScale = 1
     End Sub
 
     ''' <summary>

@@ -48,26 +48,27 @@ Partial Friend Class MyApplication
         If Not NetworkInterface.GetIsNetworkAvailable() Then Exit Sub
 
         Try
-            Dim response As HttpResponseMessage = GlobalVariables.HttpClient.GetAsync(Identifier, HttpCompletionOption.ResponseHeadersRead).Result
-            If response.IsSuccessStatusCode Then
+            Using response As HttpResponseMessage = GlobalVariables.HttpClient.GetAsync(Identifier, HttpCompletionOption.ResponseHeadersRead).Result
+                If response.IsSuccessStatusCode Then
 
-                Dim contentHeaders As HttpContentHeaders = response.Content.Headers
-                Dim UpdateDate As Date = contentHeaders.LastModified.Value.UtcDateTime
-                Dim CreationTime As Date = New System.IO.FileInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).LastWriteTime
-                Dim GeneratingDate As Date = CreationTime.ToUniversalTime
-                Dim UpdateSpan As TimeSpan = UpdateDate.Subtract(GeneratingDate)
-                If UpdateSpan.TotalHours > 1 Then
-                    GlobalVariables.UpdateDate = UpdateDate
+                    Dim contentHeaders As HttpContentHeaders = response.Content.Headers
+                    Dim UpdateDate As Date = contentHeaders.LastModified.Value.UtcDateTime
+                    Dim CreationTime As Date = New System.IO.FileInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).LastWriteTime
+                    Dim GeneratingDate As Date = CreationTime.ToUniversalTime
+                    Dim UpdateSpan As TimeSpan = UpdateDate.Subtract(GeneratingDate)
+                    If UpdateSpan.TotalHours > 1 Then
+                        GlobalVariables.UpdateDate = UpdateDate
 
-                    Using Stream As System.IO.Stream = Await response.Content.ReadAsStreamAsync
-                        Dim TempFile As String = My.Computer.FileSystem.SpecialDirectories.Temp + "\" + Identifier.OriginalString.Substring(Identifier.OriginalString.LastIndexOf("/"c) + 1)
-                        Using FileStream As IO.FileStream = New IO.FileStream(TempFile, IO.FileMode.Create, IO.FileAccess.Write)
-                            Await Stream.CopyToAsync(FileStream)
+                        Using Stream As System.IO.Stream = Await response.Content.ReadAsStreamAsync
+                            Dim TempFile As String = My.Computer.FileSystem.SpecialDirectories.Temp + "\" + Identifier.OriginalString.Substring(Identifier.OriginalString.LastIndexOf("/"c) + 1)
+                            Using FileStream As IO.FileStream = New IO.FileStream(TempFile, IO.FileMode.Create, IO.FileAccess.Write)
+                                Await Stream.CopyToAsync(FileStream)
+                            End Using
+                            UpdateFile = TempFile
                         End Using
-                        UpdateFile = TempFile
-                    End Using
+                    End If
                 End If
-            End If
+            End Using
         Catch ex As Exception
         End Try
 

@@ -73,27 +73,64 @@ Public Class PrintTests
     End Sub
 
     ''' <summary>
+    ''' Chooses the sections named and clicks Print, with the document printing through the
+    ''' controller given, on paper turned as Landscape says.
+    ''' </summary>
+    Private Function PrintThrough(Controller As PrintController, Landscape As Boolean, ParamArray Sections() As String) As PrintControlForm
+        Dim Control As PrintControlForm = OpenPrintControl(Function(C, Box) Sections.Contains(Box.Name))
+        Control.Invoke(New Action(Sub()
+                                      Dim Document = CType(GetType(PrintControlForm).GetProperty("m_PrintDocument", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Control), PrintDocument)
+                                      Document.PrintController = Controller
+                                      Document.DefaultPageSettings.Landscape = Landscape
+                                  End Sub))
+        Print(Control, "OK")
+        Return Control
+    End Function
+
+    ''' <summary>
     ''' The pages that printing the sections named makes, printed as the Print button does, but
     ''' into a preview.
     ''' </summary>
-    Private Function PreviewPages(ParamArray Sections() As String) As PreviewPageInfo()
-        Dim Control As PrintControlForm = OpenPrintControl(Function(C, Box) Sections.Contains(Box.Name))
+    Private Function PreviewPages(Landscape As Boolean, ParamArray Sections() As String) As PreviewPageInfo()
         Dim Preview As New PreviewPrintController
-        Control.Invoke(New Action(Sub()
-                                      Dim Document = CType(GetType(PrintControlForm).GetProperty("m_PrintDocument", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Control), PrintDocument)
-                                      Document.PrintController = Preview
-                                  End Sub))
-        Print(Control, "OK")
+        Dim Control As PrintControlForm = PrintThrough(Preview, Landscape, Sections)
         App.WaitFor(Function() Not App.Form.IsPrintJobRunning AndAlso Control.IsDisposed, "the print job to end")
         Return Preview.GetPreviewPageInfo()
     End Function
 
     <Theory>
-    <InlineData(3, "chkSatellite", "chkSurface", "chkPress500", "chkWindAndSeaNorth")>
+    <InlineData(2, "chkSatellite", "chkSurface", "chkPress500", "chkWindAndSeaNorth")>
     <InlineData(3, "chkWxNaB", "chkWxMed", "chkSynop")>
-    <InlineData(9, "chkSatellite", "chkSurface", "chkPress500", "chkWindAndSeaNorth", "chkWindAndSeaBaltic", "chkWindAndSeaMedW", "chkWindAndSeaMedE", "chkWxNaB", "chkWxMed", "chkSynop")>
+    <InlineData(8, "chkSatellite", "chkSurface", "chkPress500", "chkWindAndSeaNorth", "chkWindAndSeaBaltic", "chkWindAndSeaMedW", "chkWindAndSeaMedE", "chkWxNaB", "chkWxMed", "chkSynop")>
     Public Sub SectionsMakeTheirPages(Pages As Integer, ParamArray Sections() As String)
-        Assert.Equal(Pages, PreviewPages(Sections).Length)
+        Assert.Equal(Pages, PreviewPages(False, Sections).Length)
+    End Sub
+
+    <Fact>
+    Public Sub WindAndSeaMapsTallerThanALandscapePageShrinkOntoOne()
+        Assert.Equal(2, PreviewPages(True, "chkWindAndSeaNorth", "chkWindAndSeaBaltic").Length)
+    End Sub
+
+    ''' <summary>
+    ''' A printer that is no longer there when the job starts.
+    ''' </summary>
+    Private NotInheritable Class GonePrinter
+        Inherits StandardPrintController
+        Friend Thrown As Exception
+        Public Overrides Sub OnStartPrint(Document As PrintDocument, e As PrintEventArgs)
+            Thrown = New InvalidPrinterException(Document.PrinterSettings)
+            Throw Thrown
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub APrinterThatFailsIsReportedAndTheJobEnds()
+        Dim Printer As New GonePrinter
+        Dim Control As PrintControlForm = PrintThrough(Printer, False, "chkSynop")
+        Dim Message = WaitForMessageBox()
+        Message.Box.Invoke(New Action(AddressOf Message.Box.Close))
+        Assert.Equal(Printer.Thrown.Message, Message.Text)
+        App.WaitFor(Function() Not App.Form.IsPrintJobRunning AndAlso Control.IsDisposed, "the print job to end")
     End Sub
 
     <Fact>
