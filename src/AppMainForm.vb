@@ -689,8 +689,9 @@ Public Class AppMainForm
             G.PixelOffsetMode = Drawing2D.PixelOffsetMode.HighQuality
             G.DrawImage(IconBitmap, 0, 0, BitmapResized.Width, BitmapResized.Height)
         End Using
+        IconBitmap.Dispose()
         lblLogo.BackgroundImageLayout = ImageLayout.Zoom
-        lblLogo.BackgroundImage = IconBitmap
+        lblLogo.BackgroundImage = BitmapResized
         lblTitle.Text = My.Application.Info.ProductName
         ' lblVersion's designer text is a format string that takes the major and minor version.
         lblVersion.Text = String.Format(lblVersion.Text, My.Application.Info.Version.Major, My.Application.Info.Version.Minor)

@@ -10,6 +10,7 @@ Public Class StartTests
                        Assert.Equal("DWDmarine", App.Form.lblTitle.Text)
                        Assert.Equal("Version 1.0", App.Form.lblVersion.Text)
                        Assert.StartsWith("Copyright ©", App.Form.lblCopyright.Text)
+                       Assert.Equal(App.Form.lblLogo.ClientSize.Height, App.Form.lblLogo.BackgroundImage.Height)
                    End Sub)
         Finally
             App.Close()
