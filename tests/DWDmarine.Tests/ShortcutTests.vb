@@ -18,10 +18,7 @@ Public Class ShortcutTests
         Directory.CreateDirectory(Folder)
         Try
             PressKey(App, Keys.Control Or Keys.F)
-            Dim Until As Date = Date.Now.AddSeconds(20)
-            While Not File.Exists(ExplorerLog) AndAlso Date.Now < Until
-                Thread.Sleep(100)
-            End While
+            SpinWait.SpinUntil(Function() File.Exists(ExplorerLog), 20000)
             Assert.StartsWith(Folder & vbLf, File.ReadAllText(ExplorerLog))
         Finally
             Directory.Delete(Folder)

@@ -30,10 +30,7 @@ Public Class UpdateTests
         Assert.StartsWith("New update available", Question.Text)
         Question.Box.Invoke(New Action(Sub() Question.Box.Controls.OfType(Of Button).First(Function(B) B.Text.Replace("&", "") = Answer).PerformClick()))
         Assert.True(App.HasEnded(), "the program did not end")
-        Dim Until As Date = Date.Now.AddSeconds(If(Starts, 30, 3))
-        While Not File.Exists(Downloaded & ".log") AndAlso Date.Now < Until
-            Thread.Sleep(100)
-        End While
+        SpinWait.SpinUntil(Function() File.Exists(Downloaded & ".log"), If(Starts, 30000, 3000))
         Assert.Equal(Starts, File.Exists(Downloaded & ".log"))
     End Sub
 
