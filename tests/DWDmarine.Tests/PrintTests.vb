@@ -130,7 +130,9 @@ Public Class PrintTests
         Dim Message = WaitForMessageBox()
         Message.Box.Invoke(New Action(AddressOf Message.Box.Close))
         Assert.Equal(Printer.Thrown.Message, Message.Text)
-        App.WaitFor(Function() Not App.Form.IsPrintJobRunning AndAlso Control.IsDisposed, "the print job to end")
+        ' A job that fails at once may end while the form is still modal, and then the form is
+        ' hidden but not disposed.
+        App.WaitFor(Function() Not App.Form.IsPrintJobRunning AndAlso Not Control.Visible, "the print job to end")
     End Sub
 
     <Fact>
