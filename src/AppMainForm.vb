@@ -183,13 +183,13 @@ Public Class AppMainForm
     ''' throws. A missing Last-Modified header makes .Value throw, which is caught the same way. The
     ''' calling thread waits on .Result.
     ''' </summary>
-    Private Shared Function [GetTimeStamp]([Identifier] As String) As Date?
-        [GetTimeStamp] = Nothing
+    Private Shared Function GetTimeStamp(Url As String) As Date?
+        GetTimeStamp = Nothing
         If NetworkInterface.GetIsNetworkAvailable Then
             Try
-                Using Response As HttpResponseMessage = My.GlobalVariables.HttpClient.GetAsync([Identifier], HttpCompletionOption.ResponseHeadersRead).Result
+                Using Response As HttpResponseMessage = My.GlobalVariables.HttpClient.GetAsync(Url, HttpCompletionOption.ResponseHeadersRead).Result
                     If Response.IsSuccessStatusCode Then
-                        [GetTimeStamp] = Response.Content.Headers.LastModified.Value.UtcDateTime
+                        GetTimeStamp = Response.Content.Headers.LastModified.Value.UtcDateTime
                     End If
                 End Using
             Catch ex As Exception
@@ -622,7 +622,7 @@ Public Class AppMainForm
     End Sub
 #End Region
 #Region "Event Handlers"
-    Private Sub TabAppMainForm_SelectingChanged(sender As Object, e As TabControlCancelEventArgs) Handles AppMainTabControl.Selecting
+    Private Sub AppMainTabControl_Selecting(sender As Object, e As TabControlCancelEventArgs) Handles AppMainTabControl.Selecting
         ' The second "=" is a comparison, so selection is cancelled exactly when the target tab is
         ' disabled. This keeps tabs unreachable until their downloads finish.
         e.Cancel = e.TabPage.Enabled = False
@@ -716,7 +716,7 @@ Public Class AppMainForm
         ' by replacing "_0", e.g. ICOOPEU12_0_1.png becomes ICOOPEU12_24_1.png. If no run answers,
         ' Index stays 0.
         For I As Integer = 0 To URLs.Length - 1
-            Dim Timestamp As Date? = [GetTimeStamp](URLs(I))
+            Dim Timestamp As Date? = GetTimeStamp(URLs(I))
             If Timestamp.HasValue Then
                 If Timestamp > LatestModelRun Then
                     LatestModelRun = Timestamp.Value

@@ -15,7 +15,7 @@ Public Class PrintControlForm
     Private m_FirstCharOnPage As Integer
 
     Private m_FileName As String = String.Empty
-    Private m_Foldername As String = String.Empty
+    Private m_FolderName As String = String.Empty
 
     Friend ReadOnly Property FileName As String
         Get
@@ -25,7 +25,7 @@ Public Class PrintControlForm
 
     Friend WriteOnly Property FolderName As String
         Set(value As String)
-            m_Foldername = value
+            m_FolderName = value
         End Set
     End Property
 
@@ -76,7 +76,7 @@ Public Class PrintControlForm
 
         Dim PdfPrinterExists As Boolean = False
 
-        Dim DialogResult As DialogResult = DialogResult.Cancel
+        Dim Result As DialogResult = DialogResult.Cancel
 
         ' The PDF printer is found by exact name; if it is missing, the user picks a printer in a
         ' dialog instead.
@@ -90,14 +90,14 @@ Public Class PrintControlForm
         If PdfPrinterExists = True Then
 
             With m_PrintDocument
-                If Not Directory.Exists(m_Foldername) Then
-                    Directory.CreateDirectory(m_Foldername)
+                If Not Directory.Exists(m_FolderName) Then
+                    Directory.CreateDirectory(m_FolderName)
                 End If
 
                 ' The name is built from the data timestamp, not the current time, so printing the
                 ' same data twice gives the same file name. That is why an existing file is
                 ' deleted first.
-                m_FileName = m_Foldername _
+                m_FileName = m_FolderName _
                     & "\" & Application.ProductName _
                     & "_" & AppMainForm.DateAndTime.ToString("yyyy-MM-dd_HH-mm-ss") & "_UTC.pdf"
 
@@ -124,7 +124,7 @@ Public Class PrintControlForm
                 .DefaultPageSettings.Landscape = False
             End With
 
-            DialogResult = DialogResult.OK
+            Result = DialogResult.OK
 
         Else
 
@@ -135,12 +135,12 @@ Public Class PrintControlForm
             }
             Dialog.PrinterSettings.Copies = 1
 
-            DialogResult = Dialog.ShowDialog()
+            Result = Dialog.ShowDialog()
 
         End If
 
         ' Cancel in the dialog starts no job, but the form is still hidden below.
-        If DialogResult = Windows.Forms.DialogResult.OK Then
+        If Result = Windows.Forms.DialogResult.OK Then
 
             ' Arguments for worker. They are accessible by the DoWork.
             Dim Arguments As New WorkerArguments With {
@@ -177,7 +177,7 @@ Public Class PrintControlForm
         ' Ends the dialog with the printer dialog's answer, which hides the form and saves the
         ' selection in OnFormClosing; PrintCompleted closes it later. (Hiding it instead leaves the
         ' main form disabled under Mono.)
-        Me.DialogResult = DialogResult
+        Me.DialogResult = Result
 
     End Sub
 

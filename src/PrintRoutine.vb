@@ -24,7 +24,7 @@ Friend Module PrintRoutine
     Private m_IsSurfacePrinted As Boolean
     Private m_Is500hPaPrinted As Boolean
     Private m_IsWindAndSeaNorthPrinted As Boolean
-    Private m_IsWndAndSeaBalticPrinted As Boolean
+    Private m_IsWindAndSeaBalticPrinted As Boolean
     Private m_IsWindAndSeaMedWPrinted As Boolean
     Private m_IsWindAndSeaMedEPrinted As Boolean
     Private m_IsWxNaBPrinted As Boolean
@@ -54,7 +54,7 @@ Friend Module PrintRoutine
         m_IsSurfacePrinted = False
         m_Is500hPaPrinted = False
         m_IsWindAndSeaNorthPrinted = False
-        m_IsWndAndSeaBalticPrinted = False
+        m_IsWindAndSeaBalticPrinted = False
         m_IsWindAndSeaMedWPrinted = False
         m_IsWindAndSeaMedEPrinted = False
         m_IsWxNaBPrinted = False
@@ -254,7 +254,7 @@ Friend Module PrintRoutine
                 End If
 
                 ' # Wind und See Ostsee
-                If m_WindAndSeaBaltic AndAlso Not m_IsWndAndSeaBalticPrinted Then
+                If m_WindAndSeaBaltic AndAlso Not m_IsWindAndSeaBalticPrinted Then
                     ' Same layout and page break rule as the North Sea maps.
                     CursorRect.Width /= 2
                     Dim ZielHoehe = CursorRect.Width / 640 * 468
@@ -281,7 +281,7 @@ Friend Module PrintRoutine
                     CursorRect.Y += CursorRect.Height + 20
                     CursorRect.Height = InnerRect.Bottom - CursorRect.Y
                     CursorRect.Width = InnerRect.Width
-                    m_IsWndAndSeaBalticPrinted = True
+                    m_IsWindAndSeaBalticPrinted = True
                     m_FirstCharOnPage = -1
                 End If
 

@@ -43,12 +43,12 @@ Partial Friend Class MyApplication
         System.Windows.Forms.Application.Exit()
     End Sub
 
-    Private Shared Async Sub DownloadUpdateAsync(Identifier As Uri)
+    Private Shared Async Sub DownloadUpdateAsync(UpdateUri As Uri)
         Dim UpdateFile As String = String.Empty
         If Not NetworkInterface.GetIsNetworkAvailable() Then Exit Sub
 
         Try
-            Using response As HttpResponseMessage = GlobalVariables.HttpClient.GetAsync(Identifier, HttpCompletionOption.ResponseHeadersRead).Result
+            Using response As HttpResponseMessage = GlobalVariables.HttpClient.GetAsync(UpdateUri, HttpCompletionOption.ResponseHeadersRead).Result
                 If response.IsSuccessStatusCode Then
 
                     Dim contentHeaders As HttpContentHeaders = response.Content.Headers
@@ -60,7 +60,7 @@ Partial Friend Class MyApplication
                         GlobalVariables.UpdateDate = UpdateDate
 
                         Using Stream As System.IO.Stream = Await response.Content.ReadAsStreamAsync
-                            Dim TempFile As String = My.Computer.FileSystem.SpecialDirectories.Temp + "\" + Identifier.OriginalString.Substring(Identifier.OriginalString.LastIndexOf("/"c) + 1)
+                            Dim TempFile As String = My.Computer.FileSystem.SpecialDirectories.Temp + "\" + UpdateUri.OriginalString.Substring(UpdateUri.OriginalString.LastIndexOf("/"c) + 1)
                             Using FileStream As IO.FileStream = New IO.FileStream(TempFile, IO.FileMode.Create, IO.FileAccess.Write)
                                 Await Stream.CopyToAsync(FileStream)
                             End Using
