@@ -120,8 +120,7 @@ Public Class AppMainForm
         ' nothing is done, e.g. printing before the charts have loaded.
         If keyData = (m_KeyPrint Or Keys.Control) AndAlso Not m_IsPrintJobRunning Then
             If tabSurface.Enabled Then
-                Dim SF As New PrintControlForm With {.FolderName = m_FolderName}
-                m_PrintControl = SF
+                m_PrintControl = New PrintControlForm With {.FolderName = m_FolderName}
                 m_PrintControl.Location = New Point((ClientSize.Width - PrintControlForm.Width) \ 2,
                     (ClientSize.Height - PrintControlForm.Height) \ 2)
                 m_PrintControl.ShowDialog()
@@ -680,7 +679,7 @@ Public Class AppMainForm
 #Region "Initialization Procedures"
     Private Sub FillInfoTab()
         Dim IconBitmap As Bitmap = New Icon(My.Resources.Cloud, 256, 256).ToBitmap
-        Dim ScaleFactor As Double = CDbl(lblLogo.ClientSize.Height) / CDbl(IconBitmap.Height)
+        Dim ScaleFactor As Double = lblLogo.ClientSize.Height / IconBitmap.Height
         Dim BitmapResized As New Bitmap(CInt(IconBitmap.Width * ScaleFactor), CInt(IconBitmap.Height * ScaleFactor))
 
         Using G As Graphics = Graphics.FromImage(BitmapResized)

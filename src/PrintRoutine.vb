@@ -479,11 +479,9 @@ Friend Module PrintRoutine
         ' before Print runs.
         m_PrintDocument = Arguments.PrintDocument
 
+        ' An error goes on to the worker, which hands it to PrintCompleted, which tells the user.
         Try
             m_PrintDocument.Print()
-        Catch ex As Exception
-            ' The worker hands the error on to PrintCompleted, which tells the user.
-            Throw
         Finally
             ' The scale holds for this job only.
             TextScale = 1

@@ -1,6 +1,5 @@
 Imports System.ComponentModel
 Imports System.Net.Http
-Imports System.Net.Http.Headers
 Imports System.Net.NetworkInformation
 Imports Microsoft.VisualBasic.ApplicationServices
 
@@ -51,10 +50,8 @@ Partial Friend Class MyApplication
             Using response As HttpResponseMessage = GlobalVariables.HttpClient.GetAsync(UpdateUri, HttpCompletionOption.ResponseHeadersRead).Result
                 If response.IsSuccessStatusCode Then
 
-                    Dim contentHeaders As HttpContentHeaders = response.Content.Headers
-                    Dim UpdateDate As Date = contentHeaders.LastModified.Value.UtcDateTime
-                    Dim CreationTime As Date = New System.IO.FileInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).LastWriteTime
-                    Dim GeneratingDate As Date = CreationTime.ToUniversalTime
+                    Dim UpdateDate As Date = response.Content.Headers.LastModified.Value.UtcDateTime
+                    Dim GeneratingDate As Date = New System.IO.FileInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).LastWriteTime.ToUniversalTime
                     Dim UpdateSpan As TimeSpan = UpdateDate.Subtract(GeneratingDate)
                     If UpdateSpan.TotalHours > 1 Then
                         GlobalVariables.UpdateDate = UpdateDate
