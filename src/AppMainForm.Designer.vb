@@ -488,9 +488,6 @@ Partial Class AppMainForm
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents tabControl As ccTabControl
-    Friend WithEvents tabForecast As TabPage
-    Friend WithEvents txtForecast As TextBox
     Friend WithEvents AppMainTabControl As ccTabControl
     Friend WithEvents tabSat As TabPage
     Friend WithEvents tabWx As TabPage

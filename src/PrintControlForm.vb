@@ -11,9 +11,6 @@ Public Class PrintControlForm
     End Sub
     Private WithEvents m_PrintDocument As New Printing.PrintDocument
 
-    Private m_PageNum As Integer
-    Private m_FirstCharOnPage As Integer
-
     Private m_FileName As String = String.Empty
     Private m_FolderName As String = String.Empty
 

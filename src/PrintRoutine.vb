@@ -7,7 +7,6 @@ Imports System.Runtime.CompilerServices
 ''' time.
 ''' </summary>
 Friend Module PrintRoutine
-    Private ReadOnly m_FileName As String = String.Empty
     Private m_Satellite As Boolean
     Private m_Surface As Boolean
     Private m_Press500 As Boolean
